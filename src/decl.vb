@@ -29,8 +29,8 @@ Module decl
     ''' crColor is a GDI COLORREF (0x00BBGGRR), so Color.ToArgb needs red and blue swapped first.
     ''' </summary>
     Public Declare Function CreatePen Lib "gdi32" Alias "CreatePen" (ByVal nPenStyle As Integer, ByVal nWidth As Integer, ByVal crColor As Integer) As Integer
-    Public Declare Function SelectObject Lib "gdi32" Alias "SelectObject" (ByVal hDC As Integer, ByVal hObject As Integer) As Integer
-    Public Declare Function LineTo Lib "gdi32" Alias "LineTo" (ByVal hDC As Integer, ByVal x2 As Integer, ByVal y2 As Integer) As Integer
+    Public Declare Function SelectObject Lib "gdi32" Alias "SelectObject" (ByVal hDC As IntPtr, ByVal hObject As Integer) As Integer
+    Public Declare Function LineTo Lib "gdi32" Alias "LineTo" (ByVal hDC As IntPtr, ByVal x2 As Integer, ByVal y2 As Integer) As Integer
     ''' <summary>
     ''' Select the old object back before deleting a pen that is still in a DC.
     ''' </summary>
@@ -40,7 +40,7 @@ Module decl
     ''' Sets the start point for LineTo; pass 0 as mypoint to skip returning the previous position.
     ''' </summary>
     <DllImport("gdi32.dll", EntryPoint:="MoveToEx")>
-    Public Function MoveToEx(ByVal hdc As Integer, ByVal X As Integer, ByVal Y As Integer, ByVal mypoint As Integer) As Boolean
+    Public Function MoveToEx(ByVal hdc As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal mypoint As Integer) As Boolean
     End Function
 
     Public colobj As New colorcl
