@@ -108,11 +108,13 @@ Public Class Fcolor
         Dim n As Integer = numberofcolors()
         Dim w As Integer = Math.Max(strip.Width, 1)
         Dim bm As New Bitmap(w, strip.Height)
-        Dim i As Integer
+        Dim i, left, right As Integer
         Using g As Graphics = Graphics.FromImage(bm), br As New SolidBrush(Color.White)
             For i = 0 To n - 1
+                left = CInt(CLng(i) * w \ n)
+                right = CInt(CLng(i + 1) * w \ n)
                 br.Color = ColorTranslator.FromOle(colorsequence(i))
-                g.FillRectangle(br, CInt(CLng(i) * w \ n), 0, CInt(CLng(i + 1) * w \ n - CLng(i) * w \ n), bm.Height)
+                g.FillRectangle(br, left, 0, right - left, bm.Height)
             Next
         End Using
         If strip.Image IsNot Nothing Then strip.Image.Dispose()

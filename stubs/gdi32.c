@@ -39,6 +39,12 @@ static dc *finddc(void *hdc)
     return d;
 }
 
+/* the pen behind a handle, or NULL where the handle names no live pen */
+static pen *findpen(int obj)
+{
+    return obj >= 1 && obj <= npens && pens[obj - 1].used ? &pens[obj - 1] : NULL;
+}
+
 int CreatePen(int style, int width, int color)
 {
     int i;
@@ -56,8 +62,9 @@ int CreatePen(int style, int width, int color)
 
 int DeleteObject(int obj)
 {
-    if (obj < 1 || obj > npens || !pens[obj - 1].used) return 0;
-    pens[obj - 1].used = 0;
+    pen *p = findpen(obj);
+    if (!p) return 0;
+    p->used = 0;
     return 1;
 }
 
@@ -81,15 +88,16 @@ int MoveToEx(void *hdc, int x, int y, int point)
 int LineTo(void *hdc, int x, int y)
 {
     dc *d = finddc(hdc);
+    pen *p = findpen(d->pen);
     GpGraphics *graphics = hdc;
     GpPen *gp;
     unsigned int c;
     int status;
-    if (d->pen < 1 || d->pen > npens || !pens[d->pen - 1].used) return 0;
-    c = (unsigned int)pens[d->pen - 1].color;
+    if (!p) return 0;
+    c = (unsigned int)p->color;
     /* COLORREF 0x00BBGGRR to ARGB 0xFFRRGGBB */
     c = 0xFF000000u | ((c & 0xFF) << 16) | (c & 0xFF00) | ((c >> 16) & 0xFF);
-    if (GdipCreatePen1(c, (float)pens[d->pen - 1].width, UNIT_PIXEL, &gp) != 0) return 0;
+    if (GdipCreatePen1(c, (float)p->width, UNIT_PIXEL, &gp) != 0) return 0;
     GdipSetPenStartCap(gp, LINE_CAP_ROUND);
     GdipSetPenEndCap(gp, LINE_CAP_ROUND);
     /* libgdiplus keeps the Graphics busy while its HDC is out */
