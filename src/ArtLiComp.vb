@@ -207,12 +207,13 @@ Public Class ArtLiComp
             If colorshift < 100 Then
                 ' The line's colours are squeezed into shift entries and then repeated along the
                 ' line. With 200 points and colorshift 25, a 50-colour cycle is repeated 4 times.
+                ' A shift that rounds below 1 gets the one entry that redimcolors returns.
                 shift = (u + 1) * colorshift / 100
                 redimcolors(colorsequence2, shift, colorsequenceafter)
                 Dim i As Integer
                 Dim n As Integer
                 For i = 0 To u
-                    n = i Mod shift
+                    n = i Mod (UBound(colorsequence2) + 1)
                     colorsequenceafter(i) = colorsequence2(n)
                 Next
             End If
@@ -252,8 +253,8 @@ Public Class ArtLiComp
                             rw = widthend + CInt(widthinc * Math.Sin(16 * Math.PI * j / u))
                     End Select
 
-                    ' Only mode 2 is stored mirrored here; mode 12 is not.
-                    If widthandcolormode = 2 Then
+                    ' Only modes 2 and 12 are stored mirrored here.
+                    If widthandcolormode Mod 10 = 2 Then
                         widthsequence(u - j) = rw
                     Else
                         widthsequence(j) = rw
@@ -287,9 +288,9 @@ Public Class ArtLiComp
                             rw = widthstart + CInt((widthend * Math.Sin(16 * Math.PI * j / u)))
                     End Select
 
-                    ' Modes 1 and 2 keep index order here; every other mode is written mirrored at
-                    ' u - j.
-                    If widthandcolormode = 1 Or widthandcolormode = 2 Then
+                    ' Modes 1, 2, 11 and 12 keep index order here; every other mode is written
+                    ' mirrored at u - j.
+                    If widthandcolormode Mod 10 = 1 Or widthandcolormode Mod 10 = 2 Then
                         widthsequence(j) = rw
                     Else
                         widthsequence(u - j) = rw
@@ -490,46 +491,48 @@ Public Class ArtLiComp
         'simply repeating the last width if the amount of widths is less the line basing count
         graphicnew = Graphics.FromImage(bmcurrent)
         canvas = graphicnew.GetHdc()
-        ' Missing widths are filled with the last width, and the caller's array grows with them.
-        ' Colours are not padded, so colorsequence must reach index upu - 1.
-        If uw < upu Then
-            ReDim Preserve widthsequence(upu)
-            For i = uw + 1 To upu
-                widthsequence(i) = stiftdicke
-            Next
-        End If
-
-        erg = decl.MoveToEx(canvas, shortlines(0).X, shortlines(0).Y, (IntPtr.Zero))
-
-        For i = 0 To upu - 1
-
-
-            stiftdicke = widthsequence(i)
-            x = shortlines(i).X
-            y = shortlines(i).Y
-
-            ' A point whose colour equals transparentcolor only moves the pen, so that segment is
-            ' not drawn. A negative transparentcolor turns this off.
-            If transparentcolor < 0 Or transparentcolor <> colorsequence(i) Then
-                stiftfarbe = colorsequence(i)
-
-                stifth = decl.CreatePen(u, stiftdicke, stiftfarbe)
-                c = decl.SelectObject(canvas, stifth)
-                erg = decl.LineTo(canvas, x, y)
-                ' The previous object is selected back before deleting, because a GDI object still
-                ' selected into a device context cannot be deleted.
-                stifth = decl.SelectObject(canvas, c)
-                erg = decl.DeleteObject(stifth)
-
-            Else
-                erg = decl.MoveToEx(canvas, x, y, (IntPtr.Zero))
+        Try
+            ' Missing widths are filled with the last width, and the caller's array grows with them.
+            ' Colours are not padded, so colorsequence must reach index upu - 1.
+            If uw < upu Then
+                ReDim Preserve widthsequence(upu)
+                For i = uw + 1 To upu
+                    widthsequence(i) = stiftdicke
+                Next
             End If
-        Next
 
-        ' The HDC is released before the Graphics is disposed, and the Graphics is not used for
-        ' drawing while the HDC is held.
-        graphicnew.ReleaseHdc(canvas)
-        graphicnew.Dispose()
+            erg = decl.MoveToEx(canvas, shortlines(0).X, shortlines(0).Y, (IntPtr.Zero))
+
+            For i = 0 To upu - 1
+
+
+                stiftdicke = widthsequence(i)
+                x = shortlines(i + 1).X
+                y = shortlines(i + 1).Y
+
+                ' A point whose colour equals transparentcolor only moves the pen, so that segment is
+                ' not drawn. A negative transparentcolor turns this off.
+                If transparentcolor < 0 Or transparentcolor <> colorsequence(i) Then
+                    stiftfarbe = colorsequence(i)
+
+                    stifth = decl.CreatePen(u, stiftdicke, stiftfarbe)
+                    c = decl.SelectObject(canvas, stifth)
+                    erg = decl.LineTo(canvas, x, y)
+                    ' The previous object is selected back before deleting, because a GDI object still
+                    ' selected into a device context cannot be deleted.
+                    stifth = decl.SelectObject(canvas, c)
+                    erg = decl.DeleteObject(stifth)
+
+                Else
+                    erg = decl.MoveToEx(canvas, x, y, (IntPtr.Zero))
+                End If
+            Next
+        Finally
+            ' The HDC is released before the Graphics is disposed, and the Graphics is not used for
+            ' drawing while the HDC is held.
+            graphicnew.ReleaseHdc(canvas)
+            graphicnew.Dispose()
+        End Try
 
     End Sub
 

@@ -73,6 +73,9 @@ Public Class ArtLiCompTests
         Assert.Equal({18, 91, 164, 237, 18, 91, 164, 237}, colours)
         stroke(0, 1, 1, Color.Black, Color.Red, 150, New Point(0, 0), New Point(7, 0))
         Assert.Equal({0, 36, 73, 109, 146, 182, 219, 255}, colours)
+        ' a shift that rounds to no entries repeats the first colour
+        stroke(0, 1, 1, Color.Red, Color.Black, 0, New Point(0, 0), New Point(7, 0))
+        Assert.Equal(Enumerable.Repeat(255, 8), colours)
     End Sub
 
     <Fact>
@@ -82,11 +85,11 @@ Public Class ArtLiCompTests
         Assert.All(widths, Sub(w) Assert.Equal(8, w))
         stroke(1, 8, 2, Color.Black, Color.Black, 100, p0, p10)
         Assert.Equal({8, 4, 2}, {widths(0), widths(5), widths(10)})
-        ' mode 2 is stored mirrored, mode 12 is not
+        ' modes 2 and 12 are stored mirrored
         stroke(2, 8, 2, Color.Black, Color.Black, 100, p0, p10)
         Assert.Equal({2, 8}, {widths(0), widths(10)})
         stroke(12, 8, 2, Color.Black, Color.Black, 100, p0, p10)
-        Assert.Equal({8, 2}, {widths(0), widths(10)})
+        Assert.Equal({2, 8}, {widths(0), widths(10)})
         stroke(4, 8, 2, Color.Black, Color.Black, 100, p0, p10)
         Assert.Equal({2, 8, 2}, {widths(0), widths(5), widths(10)})
         ' with widthstart below widthend, widthend is added on top of widthstart
