@@ -263,7 +263,7 @@ Public Class ArtLiComp
                 Else
 
                     Select Case widthandcolormode
-                        Case spraymodes.constwidmode, spraymodes.mconstwidmode
+                        Case spraymodes.Custom, spraymodes.Spotsremoval, spraymodes.constwidmode, spraymodes.mconstwidmode
                             rw = widthstart
                         Case spraymodes.Arrow1mode, spraymodes.marrow1mode
                             rw = widthend + CInt(widthinc * Math.Sin((Math.PI * j / (2 * u))))

@@ -83,6 +83,8 @@ Public Class ArtLiCompTests
         Dim p0 As New Point(0, 0), p10 As New Point(10, 0)
         stroke(0, 8, 2, Color.Black, Color.Black, 100, p0, p10)
         Assert.All(widths, Sub(w) Assert.Equal(8, w))
+        stroke(-2, 2, 8, Color.Blue, Color.Blue, 100, p0, p10)
+        Assert.All(widths, Sub(w) Assert.Equal(2, w))
         stroke(1, 8, 2, Color.Black, Color.Black, 100, p0, p10)
         Assert.Equal({8, 4, 2}, {widths(0), widths(5), widths(10)})
         ' modes 2 and 12 are stored mirrored
