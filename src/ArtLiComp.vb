@@ -12,7 +12,6 @@ Public Class ArtLiComp
     ''' </summary>
     Private colorsequence() As Integer = {RGB(255, 0, 0), RGB(0, 0, 255), RGB(0, 255, 0), RGB(255, 255, 0), RGB(255, 0, 0), RGB(255, 128, 0), RGB(255, 0, 255), _
                         RGB(0, 255, 255), 12615808}
-    Private colorsequenceafter() As Integer
     Const numbercolordisplay = 48
 
 

@@ -10,7 +10,7 @@ Friend Class colorcl
     ''' Scratch fields for colorgrad and NumberStrCol, overwritten on every call.
     ''' </summary>
     Dim s, h, l As Single
-    Dim B2, R2, G1, b, r, G, R1, B1, G2, bb As Integer
+    Dim B2, R2, G1, b, r, G, R1, B1, G2 As Integer
     Dim colors(), savecolors() As Integer
     Dim rotation() As Integer
     Const maxamountofcolors As Integer = 90000
@@ -127,7 +127,7 @@ Friend Class colorcl
                             ByVal addel As Integer)
         ' With addel = 0 the entry at Index is removed and the rest shift down. Otherwise rab is
         ' inserted at Index; for example, A B C with Index 1 and rab X becomes A X B C.
-        Dim i, j, k, cchange As Integer
+        Dim i, cchange As Integer
         If addel = 0 Then
             For i = Index To UBound(colors) - 1
                 colors(i) = colors(i + 1)
@@ -161,9 +161,7 @@ Friend Class colorcl
                          ByVal Fcolor As Integer, _
                          ByVal scolor As Integer)
         Dim rab As Integer
-        Dim e As Double
         Dim fluk As Single
-        e = 2.718282
         Dim j As Integer
         Dim ttt1 As Integer
         Dim ttt2 As Single
@@ -173,8 +171,6 @@ Friend Class colorcl
         Dim D As Double
         D = 3.1416
         Dim quick1, quick2 As Single
-        Dim nouj As Double
-        nouj = 255 / e
         If Fcolor < 1 Or _
                scolor < 1 Then Exit Sub
 
@@ -289,8 +285,6 @@ Friend Class colorcl
         ' first argument is the end value. numbcolors must not be zero.
         Dim Q As Double 'Число эйлера
         Q = 2.718282
-        Dim D As Double 'Число пи
-        D = 3.1416
         Dim quick1 As Double
         Dim nouj As Double
         nouj = 255 / Q
@@ -386,7 +380,7 @@ Friend Class colorcl
         Dim rbval As Integer
         Dim cou2 As Integer
         Dim colinx As Single = (UBound(colors) + 1) / (zindex + 1)
-        Dim bu, bu2, bu3, cou1 As Integer
+        Dim bu, cou1 As Integer
         rbval = 0
         For cou2 = 0 To zindex - 1
             bu = (cou2 + 1) * colinx - 1
