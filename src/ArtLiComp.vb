@@ -420,7 +420,7 @@ Public Class ArtLiComp
                         ' RGB() packs red in the low byte, green in the second and blue in the
                         ' third. Each channel is summed on its own so the average does not carry
                         ' between channels.
-                        R = R + CShort(col And &HFF)
+                        R = R + (col And &HFF)
                         G = G + (col And &HFF00) \ &H100
                         B = B + (col And &HFF0000) \ &H10000
                     Next
@@ -440,7 +440,7 @@ Public Class ArtLiComp
                 B = 0
                 For icol = k To a
                     col = colors(icol - 1)
-                    R = R + CShort(col And &HFF)
+                    R = R + (col And &HFF)
                     G = G + (col And &HFF00) \ &H100
                     B = B + (col And &HFF0000) \ &H10000
                 Next
@@ -500,7 +500,7 @@ Public Class ArtLiComp
                 Next
             End If
 
-            erg = decl.MoveToEx(canvas, shortlines(0).X, shortlines(0).Y, (IntPtr.Zero))
+            erg = decl.MoveToEx(canvas, shortlines(0).X, shortlines(0).Y, 0)
 
             For i = 0 To upu - 1
 
@@ -523,7 +523,7 @@ Public Class ArtLiComp
                     erg = decl.DeleteObject(stifth)
 
                 Else
-                    erg = decl.MoveToEx(canvas, x, y, (IntPtr.Zero))
+                    erg = decl.MoveToEx(canvas, x, y, 0)
                 End If
             Next
         Finally

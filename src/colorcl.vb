@@ -605,14 +605,13 @@ Friend Class colorcl
             For cou2 = 1 To amountbrpoints - 1
                 razn = Q * cou2
                 razn1 = razn - teki + 1
-                Dim qr, qg, qb, qrgb, qintr As Integer
+                Dim qr, qg, qb, qrgb As Integer
                 qr = 0
                 qg = 0
                 qb = 0
                 For cou1 = teki To razn
                     qrgb = colors(cou1 - 1)
-                    qintr = (qrgb And RMask)
-                    qr = qr + qintr
+                    qr = qr + (qrgb And RMask)
                     qg = qg + ((qrgb And GMask) \ (GMask \ 255))
                     qb = qb + ((qrgb And BMask) \ (BMask \ 255))
                 Next cou1
@@ -626,14 +625,13 @@ Friend Class colorcl
             teki = razn + 1
             razn = pnt
             razn1 = razn - teki + 1
-            Dim qr1, qg1, qb1, qrgb1, qintr1 As Integer
+            Dim qr1, qg1, qb1, qrgb1 As Integer
             qr1 = 0
             qg1 = 0
             qb1 = 0
             For cou1 = teki To razn
                 qrgb1 = colors(cou1 - 1)
-                qintr1 = (qrgb1 And RMask)
-                qr1 = qr1 + qintr1
+                qr1 = qr1 + (qrgb1 And RMask)
                 qg1 = qg1 + ((qrgb1 And GMask) \ (GMask \ 255))
                 qb1 = qb1 + ((qrgb1 And BMask) \ (BMask \ 255))
             Next cou1
