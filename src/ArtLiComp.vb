@@ -308,33 +308,33 @@ Public Class ArtLiComp
         If Math.Abs(X1 - X2) > 1 Or Math.Abs(Y1 - Y2) > 1 Then
 
 
-            Dim vzul As Integer
+            Dim steps As Integer
             If Math.Abs(X1 - X2) > Math.Abs(Y1 - Y2) Then
-                vzul = Math.Abs(X2 - X1)
+                steps = Math.Abs(X2 - X1)
             Else
-                vzul = Math.Abs(Y2 - Y1)
+                steps = Math.Abs(Y2 - Y1)
             End If
 
             Dim incX As Single
             Dim incY As Single
 
             ' Steps are measured along the longer axis, so consecutive points differ by at most
-            ' one pixel on that axis. From (0,0) to (4,2), vzul is 4 and the steps are 1 and 0.5,
-            ' so four points are appended.
-            incX = (X2 - X1) / vzul
-            incY = (Y2 - Y1) / vzul
+            ' one pixel on that axis. From (0,0) to (4,2), steps is 4 and the increments are 1 and
+            ' 0.5, so four points are appended.
+            incX = (X2 - X1) / steps
+            incY = (Y2 - Y1) / steps
 
             Dim j As Integer
             Dim v As Integer
 
-            ReDim Preserve shortlines(u + vzul)
+            ReDim Preserve shortlines(u + steps)
 
-            For j = 1 To vzul - 1
+            For j = 1 To steps - 1
                 v = u + j
                 shortlines(v).X = X1 + j * incX
                 shortlines(v).Y = Y1 + j * incY
             Next
-            u = u + vzul
+            u = u + steps
             ' The end point is set exactly instead of by the rounded step, so the chain always
             ' ends on the mouse point.
             shortlines(u).X = X2
@@ -467,7 +467,7 @@ Public Class ArtLiComp
 
     Public Sub drawline(ByRef bmcurrent As Bitmap, ByRef shortlines() As Point, ByRef colorsequence() As Integer, ByRef widthsequence() As Integer, ByVal transparentcolor As Integer)
 
-        Dim c As Integer 'handler display
+        Dim oldobject As Integer
         Dim erg As Integer 'result variable general multi-purpose
         Dim graphicnew As Graphics
         Dim canvas As IntPtr
@@ -476,9 +476,9 @@ Public Class ArtLiComp
         Dim stifth As Integer
         Dim stiftdicke As Integer
         Dim stiftfarbe As Integer
-        Dim u As Integer
+        Dim penstyle As Integer
         Dim i As Integer
-        u = 0
+        penstyle = 0
         Dim upu As Integer
 
         upu = UBound(shortlines)
@@ -514,12 +514,12 @@ Public Class ArtLiComp
                 If transparentcolor < 0 Or transparentcolor <> colorsequence(i) Then
                     stiftfarbe = colorsequence(i)
 
-                    stifth = decl.CreatePen(u, stiftdicke, stiftfarbe)
-                    c = decl.SelectObject(canvas, stifth)
+                    stifth = decl.CreatePen(penstyle, stiftdicke, stiftfarbe)
+                    oldobject = decl.SelectObject(canvas, stifth)
                     erg = decl.LineTo(canvas, x, y)
                     ' The previous object is selected back before deleting, because a GDI object still
                     ' selected into a device context cannot be deleted.
-                    stifth = decl.SelectObject(canvas, c)
+                    stifth = decl.SelectObject(canvas, oldobject)
                     erg = decl.DeleteObject(stifth)
 
                 Else

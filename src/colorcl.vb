@@ -155,33 +155,33 @@ Friend Class colorcl
         b = (diacol And 16711680) \ 65536
     End Sub
     'диапазон цветов
-    Public Sub colorgrad(ByVal lbl13 As Integer, _
-                         ByVal lbl14 As Integer, _
-                         ByVal Flag As Integer, _
-                         ByVal Fcolor As Integer, _
-                         ByVal scolor As Integer)
+    Public Sub colorgrad(ByVal firstcolor As Integer, _
+                         ByVal secondcolor As Integer, _
+                         ByVal mode As Integer, _
+                         ByVal fpoint As Integer, _
+                         ByVal spoint As Integer)
         Dim rab As Integer
-        Dim fluk As Single
+        Dim h2 As Single
         Dim j As Integer
         Dim ttt1 As Integer
-        Dim ttt2 As Single
-        Dim ttt3, ttt4 As Single
+        Dim s2 As Single
+        Dim h1, s1 As Single
         Dim Q As Integer
         Dim i As Integer
         Dim D As Double
         D = 3.1416
-        Dim quick1, quick2 As Single
-        If Fcolor < 1 Or _
-               scolor < 1 Then Exit Sub
+        Dim l2, l1 As Single
+        If fpoint < 1 Or _
+               spoint < 1 Then Exit Sub
 
-        ' fcolor and scolor are 1-based and may come in either order. j and i become the 0-based
+        ' fpoint and spoint are 1-based and may come in either order. j and i become the 0-based
         ' lower and upper ends.
-        If Fcolor <= scolor Then
-            j = Fcolor - 1
-            i = scolor - 1
+        If fpoint <= spoint Then
+            j = fpoint - 1
+            i = spoint - 1
         Else
-            i = Fcolor - 1
-            j = scolor - 1
+            i = fpoint - 1
+            j = spoint - 1
         End If
         
             If j > UBound(colors) Then
@@ -195,18 +195,18 @@ Friend Class colorcl
             End If
             ' NumberStrCol writes the fields r, G and b, so the start colour must be copied out
             ' before the second call.
-            NumberStrCol(lbl13)
+            NumberStrCol(firstcolor)
             R1 = r
             G1 = G
             B1 = b
-            NumberStrCol(lbl14)
+            NumberStrCol(secondcolor)
             Q = i - j
             ' A single position leaves nothing to interpolate, and the steps below divide by Q.
             If Q <= 0 Then Exit Sub
-            Select Case Flag
+            Select Case mode
                  Case 0 'По синусу
-                     ' The sine goes from 0 to pi, so the run starts and ends at lbl13 and reaches
-                     ' lbl14 only in the middle.
+                     ' The sine goes from 0 to pi, so the run starts and ends at firstcolor and
+                     ' reaches secondcolor only in the middle.
                      For ttt1 = 0 To Q
                          R2 = R1 + (r - R1) * Math.Sin(D * ttt1 / Q)
                          G2 = G1 + (G - G1) * Math.Sin(D * ttt1 / Q)
@@ -217,8 +217,8 @@ Friend Class colorcl
                 Case 1
                      Dim ot As Integer
                      ' ot is Q/2 rounded up. Filling from both ends makes the run start and end on
-                     ' lbl13 with lbl14 in the middle. For Q = 5, ot = 3 and the writes overlap at
-                     ' j+2 and j+3; the later write wins.
+                     ' firstcolor with secondcolor in the middle. For Q = 5, ot = 3 and the writes
+                     ' overlap at j+2 and j+3; the later write wins.
                      ot = (Q \ 2) + (Q Mod 2)
                      For ttt1 = 0 To ot
                          R2 = (r - R1) * ttt1 / ot + R1
@@ -243,17 +243,17 @@ Friend Class colorcl
                     ' This call is for the start colour. h, s and l are copied out before the
                     ' second call overwrites them.
                     RGBToHLS(R1, G1, B1, h, s, l)
-                    ttt3 = h
-                    ttt4 = s
-                    quick2 = l
+                    h1 = h
+                    s1 = s
+                    l1 = l
                     RGBToHLS(r, G, b, h, s, l)
                      For ttt1 = 0 To Q
                          ' Hue is interpolated on its numeric -1..5 scale with no wrap-around, so
                          ' red (0) to blue (4) passes through green (2).
-                         fluk = (h - ttt3) * ttt1 / Q + ttt3
-                         ttt2 = (s - ttt4) * ttt1 / Q + ttt4
-                         quick1 = (l - quick2) * ttt1 / Q + quick2
-                         HLSToRGB(fluk, ttt2, quick1, R2, G2, B2)
+                         h2 = (h - h1) * ttt1 / Q + h1
+                         s2 = (s - s1) * ttt1 / Q + s1
+                         l2 = (l - l1) * ttt1 / Q + l1
+                         HLSToRGB(h2, s2, l2, R2, G2, B2)
                          rab = RGB(R2, G2, B2)
                          colors(ttt1 + j) = rab
                      Next ttt1
@@ -283,20 +283,20 @@ Friend Class colorcl
                                        ByVal i As Integer) As Double
         ' Returns step i of numbcolors, going from rgb2 (i = 0) to rgb1 (i = numbcolors). The
         ' first argument is the end value. numbcolors must not be zero.
-        Dim Q As Double 'Число эйлера
-        Q = 2.718282
-        Dim quick1 As Double
-        Dim nouj As Double
-        nouj = 255 / Q
-        Dim quick1log As Double
-        Dim quick2log As Double
+        Dim e As Double 'Число эйлера
+        e = 2.718282
+        Dim curlog As Double
+        Dim scale As Double
+        scale = 255 / e
+        Dim log1 As Double
+        Dim log2 As Double
         ' Each channel is mapped to ln(c·e/255 + 1), interpolated linearly there, then mapped
         ' back. 0 and 255 map to themselves. Halfway between 0 and 255 gives about 87 rather than
         ' 128.
-        quick1log = Math.Log(rgb1 * Q / 255 + 1)
-        quick2log = Math.Log(rgb2 * Q / 255 + 1)
-        quick1 = quick2log + (quick1log - quick2log) / numbcolors * i
-        Return nouj * (Math.Exp(quick1) - 1)
+        log1 = Math.Log(rgb1 * e / 255 + 1)
+        log2 = Math.Log(rgb2 * e / 255 + 1)
+        curlog = log2 + (log1 - log2) / numbcolors * i
+        Return scale * (Math.Exp(curlog) - 1)
     End Function
     'Возвращает циглический массив в коллекции
     Public Function coli(ByVal i As Integer) As Integer
@@ -426,7 +426,7 @@ Friend Class colorcl
     Public Sub rotatecolorset(ByVal si1 As Single)
         ' Rotates from the snapshot in rotation, not from the current colors, so repeated calls do
         ' not add up. beginrotation has to run again whenever the palette changes size.
-        Dim healf1, D As Integer
+        Dim offset, D As Integer
         D = numberofcolors
         If Math.Abs(si1) > D - 1 Then
             Exit Sub
@@ -435,12 +435,12 @@ Friend Class colorcl
         Dim i As Integer
         Q = si1 + D
         ' Assigning the Single to an Integer rounds to the nearest whole step, not toward zero.
-        healf1 = Q
+        offset = Q
         For i = 0 To D - 1
-            ' rotation holds three copies of the palette, so i + healf1 stays inside it for any
+            ' rotation holds three copies of the palette, so i + offset stays inside it for any
             ' shift within ±(D-1). colors(i) takes original colour (i + shift) mod D. For example,
-            ' D = 8 and si1 = -3 give healf1 = 5, so colors(0) becomes the original colors(5).
-            colors(i) = rotation(i + healf1)
+            ' D = 8 and si1 = -3 give offset = 5, so colors(0) becomes the original colors(5).
+            colors(i) = rotation(i + offset)
         Next i
     End Sub
     ' Сохранение последнего рукея
